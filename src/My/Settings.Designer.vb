@@ -43,4 +43,13 @@ Namespace My
 End Namespace
 
 Namespace My
+
+    Friend Module MySettingsProperty
+
+        Friend ReadOnly Property Settings() As MySettings
+            Get
+                Return MySettings.Default
+            End Get
+        End Property
+    End Module
 End Namespace
